@@ -51,8 +51,12 @@ Public Class ImpEFDTests
     End Function
 
     <Fact>
-    Public Sub Start_reads_the_server_from_siaf_ini()
+    Public Sub Start_opens_the_default_instance_and_reads_the_server_from_siaf_ini()
         Dim form = Monitor()
+        Dim application = setupSIAF.My.MyProject.Application
+        Dim flags = BindingFlags.NonPublic Or BindingFlags.Instance
+        application.GetType().GetMethod("OnCreateMainForm", flags).Invoke(application, Nothing)
+        Assert.Same(form, application.GetType().GetProperty("MainForm", flags).GetValue(application))
         BuscaServidor()
         Assert.Equal(db.Server, form.xServer.Text)
     End Sub
