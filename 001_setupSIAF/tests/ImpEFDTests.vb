@@ -147,6 +147,6 @@ Public Class ImpEFDTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If form IsNot Nothing AndAlso Not form.IsDisposed Then form.Close()
+        If form IsNot Nothing Then form.Dispose()
     End Sub
 End Class
