@@ -63,7 +63,7 @@ def to_sqlite(sql):
 
 class Connection(socketserver.BaseRequestHandler):
     def read_message(self):
-        kind, data = None, b""
+        data = b""
         while True:
             header = self.recv_exactly(8)
             if header is None:
@@ -82,12 +82,12 @@ class Connection(socketserver.BaseRequestHandler):
             data += chunk
         return data
 
-    def send_message(self, data, kind=0x04):
+    def send_message(self, data):
         step = self.packet_size - 8
         parts = [data[i:i + step] for i in range(0, len(data), step)] or [b""]
         for number, part in enumerate(parts, 1):
             last = number == len(parts)
-            self.request.sendall(struct.pack(">BBHHBB", kind, 1 if last else 0, len(part) + 8, 0, number % 256, 0) + part)
+            self.request.sendall(struct.pack(">BBHHBB", 0x04, 1 if last else 0, len(part) + 8, 0, number % 256, 0) + part)
 
     def handle(self):
         self.packet_size, self.db = 4096, None
