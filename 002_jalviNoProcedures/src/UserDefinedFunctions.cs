@@ -10,8 +10,9 @@ namespace jalviNo.Procedures
         [SqlFunction]
         public static SqlString FncOperCFOP(SqlString CFOP, SqlString CST, SqlInt32 Multa, SqlInt32 Oper)
         {
-            // Only the second character of each code is compared, and a null value or one shorter
-            // than two characters throws here.
+            // Only the second character of each code is compared; a null code, or one shorter than
+            // two characters, has none and gives null.
+            if (CFOP.IsNull || CST.IsNull || CFOP.Value.Length < 2 || CST.Value.Length < 2) return SqlString.Null;
             var cst = CST.Value.Substring(1, 1);
             var cfop = CFOP.Value.Substring(1, 1);
             if (Multa < 10 && (cfop == "4" || cst == "1" || cst == "3" || cst == "6" || cst == "7"))
@@ -54,11 +55,12 @@ namespace jalviNo.Procedures
             // An index of 0 returns the number of fields instead of a field, for example "a;b;c"
             // gives "3".
             if (Qt_Indice.Value == 0) return Ds_Cadeia.Length.ToString();
-            if (Ds_Cadeia.Length < (Qt_Indice.Value)) return SqlString.Null;
+            if (Ds_Cadeia.Length < Math.Abs(Qt_Indice.Value)) return SqlString.Null;
 
             // A negative index counts from the end, so -1 picks the last field.
             string Ds_Return = fIndice > 0? Ds_Cadeia[fIndice - 1]: Ds_Cadeia[Ds_Cadeia.Length - Math.Abs(fIndice)];
 
+            if (Ds_Tipo.IsNull) return Ds_Return;
             if (Ds_Return == "") if (Ds_Tipo.Value == "N") return "0"; else return Ds_Return;
 
             if (Ds_Tipo.Value == "D")
