@@ -80,9 +80,9 @@ Public Class ImpEFD
                     xDBase.Text = Mid(arg, 3, Len(arg) - 2)
                 End If
                 If Mid(arg, 1, 2) = "p:" Then
-                    ' The value loses both the "p:" prefix and its last character, so "p:C:\efd\"
-                    ' becomes "C:\efd".
-                    pathArquivos.Text = Mid(arg, 3, Len(arg) - 3)
+                    ' The value loses the "p:" prefix and its trailing separator, so "p:C:\efd\"
+                    ' and "p:C:\efd" both become "C:\efd".
+                    pathArquivos.Text = Mid(arg, 3).TrimEnd("\"c, "/"c)
                 End If
             Next
         End If

@@ -8,6 +8,7 @@ Module mdlFunction
         Dim StringReader As New System.IO.StreamReader("C:\siaf\siaf.ini")
         ' The whole file content becomes the server name.
         ImpEFD.xServer.Text = StringReader.ReadToEnd
+        StringReader.Close()
         Return True
     End Function
     Public Sub carregarArqImportar(ByVal Pasta As String)

@@ -59,6 +59,16 @@ Public Class ImpEFDTests
         Assert.Same(form, application.GetType().GetProperty("MainForm", flags).GetValue(application))
         BuscaServidor()
         Assert.Equal(db.Server, form.xServer.Text)
+
+        ' Started as its users start it, with a "p:" folder that has no trailing separator: it
+        ' loads without an error and, with no import pending, closes itself at its first refresh.
+        db.Sqlite("IMPORTACAO", "delete from ctrlImportacao")
+        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "setupSIAF.exe") & """ b:IMPORTACAO ""p:" & imp & """") With {
+            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        Using monitor = Process.Start(info)
+            Assert.True(monitor.WaitForExit(60000))
+            Assert.Equal("", monitor.StandardOutput.ReadToEnd() & monitor.StandardError.ReadToEnd())
+        End Using
     End Sub
 
     <Fact>
