@@ -63,11 +63,10 @@ Public Class ImpEFDTests
         ' Started as its users start it, with a "p:" folder that has no trailing separator: it
         ' loads without an error and, with no import pending, closes itself at its first refresh.
         db.Sqlite("IMPORTACAO", "delete from ctrlImportacao")
-        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "setupSIAF.exe") & """ b:IMPORTACAO ""p:" & imp & """") With {
-            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
-        Using monitor = Process.Start(info)
+        Using monitor = StandIn.Start("mono", "setupSIAF.exe", "b:IMPORTACAO", "p:" & imp)
             Assert.True(monitor.WaitForExit(60000))
-            Assert.Equal("", monitor.StandardOutput.ReadToEnd() & monitor.StandardError.ReadToEnd())
+            Assert.Equal("", monitor.StandardOutput.ReadToEnd())
+            Assert.Equal(0, monitor.ExitCode)
         End Using
     End Sub
 

@@ -42,7 +42,7 @@ Public Class StandIn
         Return output
     End Function
 
-    Private Shared Function Start(program As String, ParamArray args() As String) As Process
+    Public Shared Function Start(program As String, ParamArray args() As String) As Process
         Dim info As New ProcessStartInfo(program, String.Join(" ", args.Select(Function(a) """" & a & """"))) With {
             .UseShellExecute = False, .RedirectStandardOutput = True,
             .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory}
