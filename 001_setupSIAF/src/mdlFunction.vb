@@ -1,10 +1,7 @@
 Imports System.IO
-Imports System.Text
 
 Module mdlFunction
     Function BuscaServidor()
-        Dim Texto As String
-        Texto = My.Computer.FileSystem.ReadAllText("C:\siaf\siaf.ini", Encoding.UTF32)
         Dim StringReader As New System.IO.StreamReader("C:\siaf\siaf.ini")
         ' The whole file content becomes the server name.
         ImpEFD.xServer.Text = StringReader.ReadToEnd
