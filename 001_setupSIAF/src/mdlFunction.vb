@@ -2,10 +2,10 @@ Imports System.IO
 
 Module mdlFunction
     Function BuscaServidor()
-        Dim StringReader As New System.IO.StreamReader("C:\siaf\siaf.ini")
+        Dim Leitor As New StreamReader("C:\siaf\siaf.ini")
         ' The whole file content becomes the server name.
-        ImpEFD.xServer.Text = StringReader.ReadToEnd
-        StringReader.Close()
+        ImpEFD.xServer.Text = Leitor.ReadToEnd
+        Leitor.Close()
         Return True
     End Function
     Public Sub carregarArqImportar(ByVal Pasta As String)
