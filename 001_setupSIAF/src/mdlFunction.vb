@@ -11,7 +11,6 @@ Module mdlFunction
     Public Sub carregarArqImportar(ByVal Pasta As String)
 
         Dim dir As New DirectoryInfo(Pasta)
-        Dim dirs() As DirectoryInfo = dir.GetDirectories()
 
         If dir.GetFiles.Length > 0 Then
             Dim f As FileInfo
