@@ -24,8 +24,6 @@ Module mdlFunction
                     ImpEFD.arqImportar.ImageIndex = 1
                 ElseIf Microsoft.VisualBasic.Right(f.Name, 3) = "XLS" Then
                     ImpEFD.arqImportar.ImageIndex = 2
-                Else
-
                 End If
             Next
         End If
@@ -53,8 +51,6 @@ Module mdlFunction
                 dir.Refresh()
                 ndPasta += 1
             Next
-        Else
-
         End If
     End Sub
 End Module
