@@ -3,7 +3,7 @@ Imports System.Data.SqlClient
 Public Class ImpEFD
 
     Private Sub carregaLogSIAF()
-        Using cn = ConSqlServer2()
+        Using cn = ConSqlServerAuditor()
             Try
                 cn.Open()
                 Dim cSelect As String = "select top 50 dtlog, txlog from logAuditor order by id desc"

@@ -8,7 +8,7 @@ Module mdlAcesso
         StrConSQL = "Data Source=" & ImpEFD.xServer.Text & "; Initial Catalog=" & ImpEFD.xDBase.Text & "; User Id=" & ConfigurationManager.AppSettings("UserId") & "; Password=" & ConfigurationManager.AppSettings("Password")
         Return New SqlConnection(StrConSQL)
     End Function
-    Function ConSqlServer2() As SqlConnection
+    Function ConSqlServerAuditor() As SqlConnection
         Dim StrConSQL As String
         ' Always uses AuditorDB, whatever database the "b:" argument gave.
         StrConSQL = "Data Source=" & ImpEFD.xServer.Text & "; Initial Catalog=AuditorDB; User Id=" & ConfigurationManager.AppSettings("UserId") & "; Password=" & ConfigurationManager.AppSettings("Password")
